@@ -11,6 +11,68 @@ namespace CU2017
     public partial class frmCU : System.Windows.Forms.Form
     {
         private long ProgressivoCU;
+        private string[] ValoriG = { "", "" };
+        private string[] ValoriH = { "" };
+
+        public frmCU()
+        {
+            InitializeComponent();
+        }
+
+        /// <summary>Shows the CU of one recipient, from module 1 of G and of H.</summary>
+        public void ApriCU(long progressivo)
+        {
+            ProgressivoCU = progressivo;
+            Text = "CU 2017 - percipiente " + progressivo;
+            RiempiDatiHG(ProgressivoCU, true, udNModuliH.Value, true, udNModuliG.Value);
+            RiempiCampiGH();
+        }
+
+        private void SvuotaCampiGH(bool G, bool H)
+        {
+            if (G)
+            {
+                txtDB001284.Text = "";
+                txtDB001478.Text = "";
+            }
+            if (H)
+            {
+                txtAU001001.Text = "";
+            }
+        }
+
+        /// <summary>
+        /// Reads the G1 row of the recipient and module moduloG when caricaG is set, and the H row
+        /// of module moduloH when caricaH is set, and keeps them for RiempiCampiGH. A module with
+        /// no row gives empty values.
+        /// </summary>
+        private void RiempiDatiHG(long progressivo, bool caricaH, decimal moduloH, bool caricaG, decimal moduloG)
+        {
+            ADODB.Connection connessione = Dati.ApriConnessione();
+            if (caricaG)
+                ValoriG = Dati.PrimaRiga(Dati.Esegui(connessione, "SELECT DB001284, DB001478 FROM G1 WHERE CodiceAz=? AND ID=? AND PROGRESSIVO=? AND MODULO=?", Dati.CodiceAz, Dati.IdFrontespizio, progressivo, (int)moduloG));
+            if (caricaH)
+                ValoriH = Dati.PrimaRiga(Dati.Esegui(connessione, "SELECT AU001001 FROM H WHERE CodiceAz=? AND ID=? AND PROGRESSIVO=? AND MODULO=?", Dati.CodiceAz, Dati.IdFrontespizio, progressivo, (int)moduloH));
+            connessione.Close();
+        }
+
+        private void RiempiCampiGH()
+        {
+            txtDB001284.Text = ValoriG[0];
+            txtDB001478.Text = ValoriG[1];
+            txtAU001001.Text = ValoriH[0];
+        }
+
+        // The two handlers below are also called with null arguments, so they read neither.
+        private void chkQuadroG_CheckedChanged(object sender, EventArgs e)
+        {
+            fraQuadroG.Enabled = chkQuadroG.Checked;
+        }
+
+        private void chkQuadroH_CheckedChanged(object sender, EventArgs e)
+        {
+            fraQuadroH.Enabled = chkQuadroH.Checked;
+        }
 
         /// <summary>
         /// Clear the G fields, reload them for the new module count, and only then refill the

@@ -643,7 +643,7 @@ Partial Public Class clsStampaModelloOrdinario
                         SvuotaCampi(CFQUADRO6, 0, CFQUADRO6.Length)
                         SvuotaCampi(G1, 0, G1.Length)
                         SvuotaCampi(G2, 0, G2.Length)
-                        SvuotaCampi(G3, 1, DC1.Length)
+                        SvuotaCampi(G3, 1, G3.Length)
 
                         AppoggioRecordsetG2 = New ADODB.Recordset
 

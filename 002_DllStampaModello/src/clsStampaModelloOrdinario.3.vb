@@ -186,7 +186,7 @@ With PDFFoglio
     
     ' A monospaced font keeps characters aligned with the template boxes at the fixed positions
     ' below.
-    Dim FontNum As Integer = .AddFont("Lucida Console", False, False, False, False, fontCharset.fcDEFAULT)
+    Dim FontNum As Integer = .AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
     .UseFont(FontNum, 8)
     nc = 337
     ' Elements 1 to 16 go into boxes 14 points apart, x from 337 to 547; element 0 is not printed.
@@ -251,7 +251,7 @@ With PDFFoglio
     .SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
     .Open(PathModelli & "\2.pdf")
     
-    Dim FontNum As Integer = .AddFont("Lucida Console", False, False, False, False, fontCharset.fcDEFAULT)
+    Dim FontNum As Integer = .AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
     .UseFont(FontNum, 8)
     nc = 120
     For N = 1 To 16
@@ -277,7 +277,7 @@ With PDFFoglio
     .SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
     .Open(PathModelli & "\3.pdf")
     
-    Dim FontNum As Integer = .AddFont("Lucida Console", False, False, False, False, fontCharset.fcDEFAULT)
+    Dim FontNum As Integer = .AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
     .UseFont(FontNum, 8)
     .ShowTextAt(475, 73, Dato(0)) ' ANNO
     .ShowTextAt(127, 146, Dato(1)) ' Codice fiscale Sociali

@@ -20,7 +20,7 @@ Partial Public Class clsStampaModelloOrdinario
 
         ' The font must be set before any ShowTextAt call. Monospaced text keeps each value's
         ' characters the same width at these fixed positions.
-        curFont = PDF6.AddFont("Lucida Console", False, False, False, False, fontCharset.defaultCharset)
+        curFont = PDF6.AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
         PDF6.UseFont(curFont, 8)
 
         PDF6.ShowTextAt(128, 27, CF)

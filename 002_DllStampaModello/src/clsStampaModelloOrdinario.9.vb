@@ -360,7 +360,7 @@ Partial Public Class clsStampaModelloOrdinario
         oPDF.ShowTextAt(291, Offset, FormattaADestra(Dato(102), 13, 2))
         oPDF.ShowTextAt(432, Offset, FormattaADestra(Dato(103), 13, 2))
         oPDF.ShowTextAt(442, Offset, FormattaADestra(Dato(103), 13, 2))
-        oPDF.ShowTextAt(466, Offset, FormattaADestra(Dato(103), 13, 2))
+        oPDF.ShowTextAt(466, Offset, FormattaADestra(Dato(104), 13, 2))
 
         Offset = 709
 

@@ -32,7 +32,7 @@ Partial Public Class clsStampaModelloSintetico
 
         ' Lucida Console is monospaced, so every character takes the same width. That fixed width
         ' is what lets a count of 89 characters stand for one row of the form.
-        lngFont1 = objPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.iDEFAULT_CHARSET)
+        lngFont1 = objPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
         objPDF.UseFont(lngFont1, 8)
 
         objPDF.ShowTextAt(128, 27, CF) 'codice fiscale

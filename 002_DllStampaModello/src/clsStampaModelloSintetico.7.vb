@@ -27,7 +27,7 @@ Partial Public Class clsStampaModelloSintetico
 
         ' Lucida Console is monospaced, so every character of a printed string takes the same
         ' width at size 8.
-        IFont = PDFDOC.AddFont("Lucida Console", False, False, False, False, fontCharset.fontCharsetDefault)
+        IFont = PDFDOC.AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
         PDFDOC.UseFont(IFont, 8)
         PDFDOC.ShowTextAt(128, 27, CF)
         ' A two-character MODULO fills both option boxes. A single character goes in the
@@ -247,7 +247,7 @@ Partial Public Class clsStampaModelloSintetico
         PDFDoc.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
 
         PDFDoc.Open(PathModelli & "\7.pdf", "")
-        IFont = PDFDoc.AddFont("Lucida Console", False, False, False, False, fontCharset.fontCharsetDefault)
+        IFont = PDFDoc.AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
         PDFDoc.UseFont(IFont, 8)
 
         PDFDoc.ShowTextAt(108, 158, Dato(13)) 'cod mec
@@ -282,7 +282,7 @@ Partial Public Class clsStampaModelloSintetico
         PDFDoc.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
         PDFDoc.Open(PathModelli & "\8.pdf", "")
 
-        IFont = PDFDoc.AddFont("Lucida Console", False, False, False, False, fontCharset.fontCharsetDefault)
+        IFont = PDFDoc.AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
         PDFDoc.UseFont(IFont, 8)
 
         'codice fis lungo 16
