@@ -27,7 +27,7 @@ namespace ADODB
         public void Open(string ConnectionString, string UserID = "", string Password = "", int Options = -1)
         {
             var ado = new DbConnectionStringBuilder { ConnectionString = ConnectionString };
-            Sqlite = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = (string)ado["Data Source"] }.ToString());
+            Sqlite = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = (string)ado["Data Source"], Pooling = false }.ToString());
             Sqlite.Open();
         }
 
