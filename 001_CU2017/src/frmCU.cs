@@ -19,7 +19,7 @@ namespace CU2017
             InitializeComponent();
         }
 
-        /// <summary>Shows the CU of one recipient, from module 1 of G and of H.</summary>
+        /// <summary>Loads the CU of one recipient, from module 1 of G and of H.</summary>
         public void ApriCU(long progressivo)
         {
             ProgressivoCU = progressivo;
@@ -63,7 +63,6 @@ namespace CU2017
             txtAU001001.Text = ValoriH[0];
         }
 
-        // The two handlers below are also called with null arguments, so they read neither.
         private void chkQuadroG_CheckedChanged(object sender, EventArgs e)
         {
             fraQuadroG.Enabled = chkQuadroG.Checked;
