@@ -1,5 +1,3 @@
-Imports Microsoft.Data.Sqlite
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Threading.Tasks
-Imports RegistrazioneCU2017.WebServiceServizioAttivazioni
-
 ''' <summary>The asynchronous calls of the activation client, against the stand-in server.</summary>
 Public Class ServizioAttivazioniTests
     Implements IDisposable

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 Public Class StampaTests
 
     Private Shared Function Importo(ByVal Valore As Decimal) As String
