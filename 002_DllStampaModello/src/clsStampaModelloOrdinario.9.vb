@@ -221,6 +221,13 @@ Partial Public Class clsStampaModelloOrdinario
     ''' this page receives, not from page 10's range.
     ''' </summary>
     Public Sub CreaFoglio12(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String)
+        SalvaFile(FoglioH(PathModelli & "\12.pdf", Dato, MODULO, CF))
+    End Sub
+
+    ''' <summary>
+    ''' Sheet 12 written on the template Modello; the short form's sheet 6 has the same layout.
+    ''' </summary>
+    Friend Shared Function FoglioH(ByVal Modello As String, ByVal Dato() As String, ByVal MODULO As String, ByVal CF As String) As PDFCreatorPilotLib.PDFDocument4
         Dim oPDF As PDFCreatorPilotLib.PDFDocument4 = New PDFCreatorPilotLib.PDFDocument4Class()
         Dim idText As Integer
         Dim k As Short = 0
@@ -229,7 +236,7 @@ Partial Public Class clsStampaModelloOrdinario
         Dim Offset As Integer = 0
 
         oPDF.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
-        oPDF.Open(PathModelli & "\12.pdf", "")
+        oPDF.Open(Modello, "")
 
         'Apro il Font
         idText = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
@@ -384,8 +391,8 @@ Partial Public Class clsStampaModelloOrdinario
         oPDF.ShowTextAt(396, Offset, FormattaADestra(Dato(137), 11, 2))
         oPDF.ShowTextAt(490, Offset, FormattaADestra(Dato(138), 11, 2))
 
-        SalvaFile(oPDF)
-    End Sub
+        Return oPDF
+    End Function
 
 
 End Class
