@@ -90,6 +90,7 @@ Partial Public Class clsStampaModelloOrdinario
 
             ' Zero means no single-recipient filter; any other value restricts table D to that
             ' PROGRESSIVO.
+            FiltroSingoloprogessivo = ""
             If Progressivo <> 0 Then
                 FiltroSingoloprogessivo = " AND PROGRESSIVO=" & Progressivo & " "
             End If

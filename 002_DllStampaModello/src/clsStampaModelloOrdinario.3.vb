@@ -76,8 +76,8 @@ FrmL.Close()
 FrmL.Dispose()
 frmProg.Close()
 frmProg.Dispose()
-' Single-file runs skip the confirmation message.
-If StampaSingola = False Then
+' Single-file runs skip the confirmation message, and so does a file that was not saved.
+If StampaSingola = False And File.Exists(NomeFile) Then
    MsgBox("Il file PDF è stato salvato nella cartella " & NomeFile & ".", MsgBoxStyle.Information, "Creazione file ultimata")
 End If
 
@@ -117,6 +117,8 @@ If File.Exists(NomeFileSalvataggio) Then
    Kill((NomeFileSalvataggio))
 End If
 FileP.SaveToFile(NomeFileSalvataggio, False)
+' A page that could not be saved is neither listed nor waited for.
+If Not File.Exists(NomeFileSalvataggio) Then Exit Sub
 Riga = New ListViewItem()
 Riga.Text = NomeFileSalvataggio
 

@@ -274,8 +274,8 @@ Partial Public Class clsStampaModelloOrdinario
 
         DatiTXT.ShowTextAt(134, 747, Dato(705)) 'VF4
 
-        ' Unlike Dato(602), this value gets no empty-string default, so callers must pass text
-        ' that CBool accepts, such as "0", "1", "True" or "False".
+        ' As for Dato(602), an empty flag becomes "0", which CBool reads as False.
+        If Len(Dato(706)) = 0 Then Dato(706) = "0"
         DatiTXT.ShowTextAt(350, 747, (DaBooleanAX(CBool(Dato(706))))) 'VF5
 
         ' Saving comes last, so every field written above is on the page when the file is saved.

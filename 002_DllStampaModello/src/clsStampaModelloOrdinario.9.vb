@@ -263,8 +263,8 @@ Partial Public Class clsStampaModelloOrdinario
 
         oPDF.ShowTextAt(168, Offset, Dato(2))
         If Prova Then Dato(3) = "1"
-        ' Dato(3) must be text that CBool accepts, such as "0", "1", "True" or "False". An empty
-        ' string raises an error here, because there is no default as on page 10.
+        ' As on page 10, an empty flag becomes "0", which CBool reads as False.
+        If Len(Dato(3)) = 0 Then Dato(3) = "0"
         oPDF.ShowTextAt(225, Offset, DaBooleanAX(CBool(Dato(3))))
         ' Amounts on this page are padded to 18 characters. The lower rows use 13 or 11
         ' characters, to match their narrower boxes.
@@ -318,7 +318,8 @@ Partial Public Class clsStampaModelloOrdinario
         oPDF.ShowTextAt(168, Offset, FormattaADestra(Dato(34), 18, 2))
         oPDF.ShowTextAt(312, Offset, FormattaADestra(Dato(35), 18, 2))
         If Prova Then Dato(36) = "1"
-        ' Dato(36) has the same rule as Dato(3): it must convert with CBool.
+        ' Dato(36) has the same rule as Dato(3).
+        If Len(Dato(36)) = 0 Then Dato(36) = "0"
         oPDF.ShowTextAt(464, Offset, DaBooleanAX(CBool(Dato(36))))
 
         Offset = 471

@@ -171,6 +171,7 @@ Partial Public Class clsStampaModelloSintetico
 
             ' Zero prints every recipient. Any other value limits table D to that single
             ' progressive number.
+            FiltroSingoloprogessivo = ""
             If Progressivo <> 0 Then
                FiltroSingoloprogessivo = " AND PROGRESSIVO=" & Progressivo & " "
             End If
@@ -251,7 +252,7 @@ Partial Public Class clsStampaModelloSintetico
             TbPrincipale = Nothing
 
 
-            ' Cleared once for the whole run. Each recipient then overwrites positions 1 up to the
+            ' Cleared here and again for each recipient, which then fills positions 1 up to the
             ' length of its own code.
             For J = 1 To 16
                CFSPEZZATO(J) = ""
@@ -294,6 +295,7 @@ Partial Public Class clsStampaModelloSintetico
                S(11) = CODSEDEI
 
                S(12) = TbPrincipale.Fields("CF").Value
+               SvuotaCampi(CFSPEZZATO, 1, 16)
                If Len(TbPrincipale.Fields("CF").Value) > 0 Then
                   N = Len(TbPrincipale.Fields("CF").Value)
                   For P = 1 To N

@@ -74,7 +74,8 @@ Partial Public Class clsStampaModelloSintetico
         FrmL.Dispose()
         frmProg.Close()
         frmProg.Dispose()
-        If StampaSingola = False Then MsgBox("Il file PDF è stato salvato nella cartella " & NomeFile & ".", vbInformation, "Creazione file ultimata")
+        ' A file that was not saved gets no message that says it was.
+        If StampaSingola = False And File.Exists(NomeFile) Then MsgBox("Il file PDF è stato salvato nella cartella " & NomeFile & ".", vbInformation, "Creazione file ultimata")
         Exit Sub
 chiudi:
         ' Unless GestioneERRORE returns "N", execution continues at the statement after the
@@ -105,6 +106,8 @@ chiudi:
         If File.Exists(NFile) = True Then Kill(NFile)
 
         FileP.SaveToFile(NFile, False)
+        ' A page that could not be saved is neither listed nor waited for.
+        If File.Exists(NFile) = False Then Exit Sub
         New1.Text = NFile
         ' The count before the add gives each item its position, zero-padded: "000", "001", and so
         ' on.

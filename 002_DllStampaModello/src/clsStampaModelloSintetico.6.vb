@@ -142,8 +142,8 @@ Partial Public Class clsStampaModelloSintetico
         pdfDocument.ShowTextAt(426, 532, FormattaADestra(Dato(581), 6, 2))
         pdfDocument.ShowTextAt(508, 532, FormattaADestra(Dato(582), 6, 2))
 
-        pdfDocument.ShowTextAt(135, 568, FormattaADestra(Dato(581), 6, 2))
-        pdfDocument.ShowTextAt(240, 568, FormattaADestra(Dato(582), 6, 2))
+        pdfDocument.ShowTextAt(135, 568, FormattaADestra(Dato(583), 6, 2))
+        pdfDocument.ShowTextAt(240, 568, FormattaADestra(Dato(584), 6, 2))
 
 
         ' DatoG is read from index 1 to 67, so it needs at least 68 elements. Index 0 is never

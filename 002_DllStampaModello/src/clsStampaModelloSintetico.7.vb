@@ -250,7 +250,7 @@ Partial Public Class clsStampaModelloSintetico
         IFont = PDFDoc.AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
         PDFDoc.UseFont(IFont, 8)
 
-        PDFDoc.ShowTextAt(108, 158, Dato(13)) 'cod mec
+        PDFDoc.ShowTextAt(108, 158, Dato(1)) 'cod mec
         PDFDoc.ShowTextAt(108, 230, Dato(12)) 'progressivo
 
 
