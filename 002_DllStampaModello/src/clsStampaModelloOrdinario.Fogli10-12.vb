@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports ADODB
-Imports MondoAbacoGestioneErrore.clsError
 
 
 Partial Public Class clsStampaModelloOrdinario

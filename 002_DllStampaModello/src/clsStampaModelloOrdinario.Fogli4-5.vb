@@ -1,5 +1,4 @@
 Imports PDFCreatorPilotLib
-Imports ZallaFenGestioneErrore
 Imports ADODB
 Partial Public Class clsStampaModelloOrdinario
 

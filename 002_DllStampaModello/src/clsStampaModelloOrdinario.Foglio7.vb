@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports ADODB
 Imports System.io
-Imports ZallaFenGestioneErrore.ClsGestioneErrore
 
 
 Partial Public Class clsStampaModelloOrdinario

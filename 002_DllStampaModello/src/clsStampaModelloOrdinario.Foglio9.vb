@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports DllGestioneErrore
 Imports ADODB
 
 Partial Public Class clsStampaModelloOrdinario

@@ -22,7 +22,7 @@ Partial Public Class clsStampaModelloOrdinario
 
         IniziaStampa = True
 
-40:     On Error GoTo Gest
+        On Error GoTo Gest
 
         ' Each upper bound covers the highest slot its sheet fills, for example D1 to 167, G2 to
         ' 917 and H to 138. Slot numbers match the field suffixes read below, so a field above the

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports ZallaFenGestioneErrore.clsGestioneErrori
-Imports System.Drawing.Text
 
 Partial Public Class clsStampaModelloOrdinario
     Dim PDFPrincipale As PDFCreatorPilotLib.PDFDocument4 = Nothing

@@ -11,13 +11,11 @@ Partial Public Class clsStampaModelloSintetico
     ''' </summary>
     Public Sub CreaFoglio4(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String, ByVal DatoG1() As String, ByVal DatoG2() As String, ByVal DatoG3() As String, ByVal DatoG4() As String)
         'FOGLIO4
-        Dim nPag As Integer
         Dim k As Short
         Dim PDFDOC As New PDFDocument4
         Dim IFont As Integer
         Dim Opzione1 As String = ""
         Dim Opzione2 As String = ""
-        Dim Ritorno As String
 
 
         'Apro il template

@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports MondoAbacoGestioneErrore.basGestioneErrore
 
 Partial Public Class clsStampaModelloSintetico
 

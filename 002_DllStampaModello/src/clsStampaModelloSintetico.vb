@@ -1,6 +1,4 @@
-Imports System.Data.OleDb
 Imports System.IO
-Imports ZallaFenGestioneErrore.Errore
 
 Partial Public Class clsStampaModelloSintetico
     Private PDFPrincipale As PDFCreatorPilotLib.PDFDocument4 = Nothing
