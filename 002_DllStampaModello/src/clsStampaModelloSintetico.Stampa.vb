@@ -28,28 +28,28 @@ Partial Public Class clsStampaModelloSintetico
       Dim Sk(1) As String
       Dim H(67) As String
       ' One slot per character of a 12-character code, indexed 1 to 12. Slot 0 is not written.
-      Dim SeqSS(12) As String
-      Dim SeqSSPF(12) As String
-      Dim SeqSSO(12) As String
-      Dim SeqSSASD(12) As String
+      Dim CFQUADRO3(12) As String
+      Dim CFQUADRO4(12) As String
+      Dim CFQUADRO5(12) As String
+      Dim CFQUADRO6(12) As String
 
-      ' REDTP3 is indexed by AU001 field suffix, up to 138.
-      Dim REDTP3(138) As String    'TP3 Quadritattica
+      ' QuadroH is indexed by AU001 field suffix, up to 138.
+      Dim QuadroH(138) As String
 
       Dim RCFRS(16) As String
       Dim NUMMOD(16) As String
 
-      Dim RC As String
-      Dim RC6 As String
-      Dim RC7 As String
-      Dim RC16 As String
+      Dim CFRAPPRESENTANTE As String
+      Dim CODICECARICA As String
+      Dim COGNOMERAPPRESENTANTE As String
+      Dim NOMERAPPRESENTANTE As String
 
-      Dim LO2017 As String
-      Dim PROV2017 As String
-      Dim CODCOMUNE2017 As String
-      Dim VIA2017 As String
-      Dim CODATTIVITAI As String
-      Dim CODSEDEI As String
+      Dim COMUNEAZ As String
+      Dim PROVINCIAAZ As String
+      Dim INDIRIZZOAZ As String
+      Dim CAPAZ As String
+      Dim CODICEATTIVITAAZ As String
+      Dim CODICESEDEAZ As String
 
       Dim Annot As Object
 
@@ -57,17 +57,17 @@ Partial Public Class clsStampaModelloSintetico
 
       Dim J As Integer
 
-      RC = ""
-      RC6 = ""
-      RC7 = ""
-      RC16 = ""
+      CFRAPPRESENTANTE = ""
+      CODICECARICA = ""
+      COGNOMERAPPRESENTANTE = ""
+      NOMERAPPRESENTANTE = ""
 
-      LO2017 = ""
-      PROV2017 = ""
-      CODCOMUNE2017 = ""
-      VIA2017 = ""
-      CODATTIVITAI = ""
-      CODSEDEI = ""
+      COMUNEAZ = ""
+      PROVINCIAAZ = ""
+      INDIRIZZOAZ = ""
+      CAPAZ = ""
+      CODICEATTIVITAAZ = ""
+      CODICESEDEAZ = ""
 
       DATAFIRMA = ""
       Dim TbPrincipale As New Recordset
@@ -97,32 +97,32 @@ Partial Public Class clsStampaModelloSintetico
 
          Prova = True
          CFAZINTERO = "XXXXXXXXXXXXXXXX"
-         Dim KF As Integer
-         For KF = 1 To 16
-            Me.CFAZ(KF) = "X"
+         Dim Indice As Integer
+         For Indice = 1 To 16
+            Me.CFAZ(Indice) = "X"
          Next
          DENOMINAZIONEAZ = "XXXXXXXXXXXXXXX"
          NOMEAZ = "XXXXXXXXXXXXXXX"
          TELAZ = "XXXXXXXXXXXXXXX"
          EMAILAZ = "XXXXXXXXXXXXXXX"
 
-         For KF = 1 To 16
-            RCFRS(KF) = "X"
+         For Indice = 1 To 16
+            RCFRS(Indice) = "X"
          Next
 
-         RC = "XXXXXXXXXXXXXXXX"
-         RC6 = "XXXXXX"
-         RC7 = "XXXXXXXXXXXXXXX"
-         RC16 = "XXXXXXXXXXXXXXX"
+         CFRAPPRESENTANTE = "XXXXXXXXXXXXXXXX"
+         CODICECARICA = "XXXXXX"
+         COGNOMERAPPRESENTANTE = "XXXXXXXXXXXXXXX"
+         NOMERAPPRESENTANTE = "XXXXXXXXXXXXXXX"
          CFINTERMEDIARIO = "XXXXXXXXXXXXXXXX"
 
-         LO2017 = "XXXXXXXXXXXXXXXX"
-         PROV2017 = "XX"
-         CODCOMUNE2017 = "XXXXX"
-         VIA2017 = "XXXXXXXXXXXXXXXX"
+         COMUNEAZ = "XXXXXXXXXXXXXXXX"
+         PROVINCIAAZ = "XX"
+         INDIRIZZOAZ = "XXXXX"
+         CAPAZ = "XXXXXXXXXXXXXXXX"
 
-         CODATTIVITAI = "XXX"
-         CODSEDEI = "XXX"
+         CODICEATTIVITAAZ = "XXX"
+         CODICESEDEAZ = "XXX"
 
          SvuotaCampi(S, 0, S.Length)
          SvuotaCampi(Sq, 0, Sq.Length)
@@ -132,18 +132,18 @@ Partial Public Class clsStampaModelloSintetico
 
          SvuotaCampi(H, 0, H.Length)
 
-         SvuotaCampi(REDTP3, 0, REDTP3.Length)
-         SvuotaCampi(SeqSS, 0, SeqSS.Length)
-         SvuotaCampi(SeqSSPF, 0, SeqSSPF.Length)
-         SvuotaCampi(SeqSSO, 0, SeqSSO.Length)
-         SvuotaCampi(SeqSSASD, 0, SeqSSASD.Length)
+         SvuotaCampi(QuadroH, 0, QuadroH.Length)
+         SvuotaCampi(CFQUADRO3, 0, CFQUADRO3.Length)
+         SvuotaCampi(CFQUADRO4, 0, CFQUADRO4.Length)
+         SvuotaCampi(CFQUADRO5, 0, CFQUADRO5.Length)
+         SvuotaCampi(CFQUADRO6, 0, CFQUADRO6.Length)
 
          CreaFoglio1(S)
          ' In the demo, every module sheet gets progressive "0", module "XX" and the placeholder
          ' company code.
          CreaFoglio2(Sq, "0", "XX", CFAZINTERO)
          CreaFoglio3(Sc, "0", "XX", CFAZINTERO, H)
-         CreaFoglio4(ScFF, "0", "XX", CFAZINTERO, SeqSS, SeqSSPF, SeqSSO, SeqSSASD)
+         CreaFoglio4(ScFF, "0", "XX", CFAZINTERO, CFQUADRO3, CFQUADRO4, CFQUADRO5, CFQUADRO6)
          Dim ST As String
          ST = ""
          ' Fills the notes field of sheet 5 with 1024 characters.
@@ -151,7 +151,7 @@ Partial Public Class clsStampaModelloSintetico
             ST = ST & "X"
          Next
          CreaFoglio5(ST, "0", "XX", CFAZINTERO)
-         CreaFoglio6(REDTP3, "0", "XX", CFAZINTERO)
+         CreaFoglio6(QuadroH, "0", "XX", CFAZINTERO)
          CreaFoglio7(S)
          CreaFoglio8(CFAZ)
 
@@ -162,7 +162,7 @@ Partial Public Class clsStampaModelloSintetico
             Dim P As Integer
             Dim X1 As Integer, X2 As Integer
 
-            Dim i, Actg, bcc, eea As Integer
+            Dim i, Indice As Integer
 
 
             For J = 0 To 16
@@ -224,17 +224,17 @@ Partial Public Class clsStampaModelloSintetico
 
                   Next
                End If
-               RC = TbPrincipale.Fields("RCF").Value
-               RC6 = TbPrincipale.Fields("RCODICECARICA").Value
-               RC7 = TbPrincipale.Fields("RCOGNOME").Value
-               RC16 = TbPrincipale.Fields("RNOME").Value
+               CFRAPPRESENTANTE = TbPrincipale.Fields("RCF").Value
+               CODICECARICA = TbPrincipale.Fields("RCODICECARICA").Value
+               COGNOMERAPPRESENTANTE = TbPrincipale.Fields("RCOGNOME").Value
+               NOMERAPPRESENTANTE = TbPrincipale.Fields("RNOME").Value
                CFINTERMEDIARIO = TbPrincipale.Fields("INTCF").Value
-               LO2017 = TbPrincipale.Fields("COMUNE").Value
-               PROV2017 = TbPrincipale.Fields("PR").Value
-               VIA2017 = TbPrincipale.Fields("CAP").Value
-               CODCOMUNE2017 = TbPrincipale.Fields("INDIRIZZO").Value
-               CODATTIVITAI = TbPrincipale.Fields("CODICEATTIVITA").Value
-               CODSEDEI = TbPrincipale.Fields("CODICESEDE").Value
+               COMUNEAZ = TbPrincipale.Fields("COMUNE").Value
+               PROVINCIAAZ = TbPrincipale.Fields("PR").Value
+               CAPAZ = TbPrincipale.Fields("CAP").Value
+               INDIRIZZOAZ = TbPrincipale.Fields("INDIRIZZO").Value
+               CODICEATTIVITAAZ = TbPrincipale.Fields("CODICEATTIVITA").Value
+               CODICESEDEAZ = TbPrincipale.Fields("CODICESEDE").Value
             End If
             TbPrincipale.Close()
             TbPrincipale = Nothing
@@ -285,14 +285,14 @@ Partial Public Class clsStampaModelloSintetico
                S(1) = CFAZINTERO
                S(2) = DENOMINAZIONEAZ
                S(3) = NOMEAZ
-               S(4) = LO2017
-               S(5) = PROV2017
-               S(6) = VIA2017
-               S(7) = CODCOMUNE2017
+               S(4) = COMUNEAZ
+               S(5) = PROVINCIAAZ
+               S(6) = CAPAZ
+               S(7) = INDIRIZZOAZ
                S(8) = TELAZ
                S(9) = EMAILAZ
-               S(10) = CODATTIVITAI
-               S(11) = CODSEDEI
+               S(10) = CODICEATTIVITAAZ
+               S(11) = CODICESEDEAZ
 
                S(12) = TbPrincipale.Fields("CF").Value
                SvuotaCampi(CFSPEZZATO, 1, 16)
@@ -375,21 +375,21 @@ Partial Public Class clsStampaModelloSintetico
                   SvuotaCampi(ScFF, 0, 76)
                   SvuotaCampi(ScFF, 801, 920)
 
-                  SvuotaCampi(SeqSS, 0, 12)
-                  SvuotaCampi(SeqSSPF, 0, 12)
-                  SvuotaCampi(SeqSSO, 0, 12)
-                  SvuotaCampi(SeqSSASD, 0, SeqSSASD.Length)
+                  SvuotaCampi(CFQUADRO3, 0, 12)
+                  SvuotaCampi(CFQUADRO4, 0, 12)
+                  SvuotaCampi(CFQUADRO5, 0, 12)
+                  SvuotaCampi(CFQUADRO6, 0, CFQUADRO6.Length)
 
 
                   SvuotaCampi(Sk, 0, 1)
 
                   ' The field name is "DB001" plus the three-digit slot number, e.g. 7 gives
                   ' "DB001007". The Sq index always equals that suffix.
-                  For Actg = 1 To 11
-                     Sq(Actg) = TbGruppo1.Fields("DB001" & Format(Actg, "000").ToString).Value
+                  For Indice = 1 To 11
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
-                  For Actg = 21 To 31
-                     Sq(Actg) = TbGruppo1.Fields("DB001" & Format(Actg, "000").ToString).Value
+                  For Indice = 21 To 31
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
                   Sq(33) = TbGruppo1.Fields("DB001033").Value
@@ -426,25 +426,25 @@ Partial Public Class clsStampaModelloSintetico
                   Sq(332) = TbGruppo1.Fields("DB001332").Value
                   Sq(333) = TbGruppo1.Fields("DB001333").Value
 
-                  For eea = 341 To 352 'Data
-                     Sq(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 341 To 352 'Data
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
 
-                  For eea = 361 To 378 'Data
-                     Sq(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 361 To 378 'Data
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
-                  For eea = 391 To 393 'Data
-                     Sq(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 391 To 393 'Data
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
-                  For eea = 411 To 423 'Data
-                     Sq(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 411 To 423 'Data
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
-                  For eea = 431 To 437 'Data
-                     Sq(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 431 To 437 'Data
+                     Sq(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
                   Sq(440) = TbGruppo1.Fields("DB001440").Value
@@ -457,26 +457,26 @@ Partial Public Class clsStampaModelloSintetico
                   ' Only slots 451 and up are written for sheet 3, so only they are cleared.
                   SvuotaCampi(Sc, 451, 813)
 
-                  For eea = 451 To 459
-                     Sc(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 451 To 459
+                     Sc(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
-                  For eea = 466 To 469
-                     Sc(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 466 To 469
+                     Sc(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
                   Sc(473) = TbGruppo1.Fields("DB001473").Value
 
-                  For eea = 475 To 478
-                     Sc(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 475 To 478
+                     Sc(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
-                  For eea = 481 To 483
-                     Sc(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 481 To 483
+                     Sc(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
-                  For eea = 496 To 501
-                     Sc(eea) = TbGruppo1.Fields("DB001" & Format(eea, "000").ToString).Value
+                  For Indice = 496 To 501
+                     Sc(Indice) = TbGruppo1.Fields("DB001" & Format(Indice, "000").ToString).Value
                   Next
 
                   ' One G2 row per recipient and module. Without it, sheets 3 and 4 are not
@@ -485,25 +485,25 @@ Partial Public Class clsStampaModelloSintetico
                   NRig.Open("SELECT * FROM G2 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                   If NRig.EOF = False Then
 
-                     For eea = 511 To 514
-                        Sc(eea) = NRig.Fields("DB001" & Format(eea, "000").ToString).Value
+                     For Indice = 511 To 514
+                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
 
-                     For eea = 531 To 536
-                        Sc(eea) = NRig.Fields("DB001" & Format(eea, "000").ToString).Value
+                     For Indice = 531 To 536
+                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
-                     For eea = 538 To 546
-                        Sc(eea) = NRig.Fields("DB001" & Format(eea, "000").ToString).Value
+                     For Indice = 538 To 546
+                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
-                     For eea = 561 To 564
-                        Sc(eea) = NRig.Fields("DB001" & Format(eea, "000").ToString).Value
+                     For Indice = 561 To 564
+                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
-                     For eea = 571 To 584
-                        Sc(eea) = NRig.Fields("DB001" & Format(eea, "000").ToString).Value
+                     For Indice = 571 To 584
+                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
                      ' Only a True flag is copied; False leaves the slot empty. The value is
@@ -705,20 +705,20 @@ Partial Public Class clsStampaModelloSintetico
 
                      ' Slot 13 joins the A13 and B13 fields. Slot 51 and slots 60 to 70 are not
                      ' read.
-                     For bcc = 1 To 50
-                        If bcc = 13 Then
-                           ScFF(bcc) = (NRig.Fields("DC001A13").Value & NRig.Fields("DC001B13").Value)
+                     For Indice = 1 To 50
+                        If Indice = 13 Then
+                           ScFF(Indice) = (NRig.Fields("DC001A13").Value & NRig.Fields("DC001B13").Value)
                         Else
-                           ScFF(bcc) = NRig.Fields("DC001" & Format(bcc, "000").ToString).Value
+                           ScFF(Indice) = NRig.Fields("DC001" & Format(Indice, "000").ToString).Value
                         End If
                      Next
 
-                     For bcc = 52 To 59
-                        ScFF(bcc) = NRig.Fields("DC001" & Format(bcc, "000").ToString).Value
+                     For Indice = 52 To 59
+                        ScFF(Indice) = NRig.Fields("DC001" & Format(Indice, "000").ToString).Value
                      Next
 
-                     For bcc = 71 To 76
-                        ScFF(bcc) = NRig.Fields("DC001" & Format(bcc, "000").ToString).Value
+                     For Indice = 71 To 76
+                        ScFF(Indice) = NRig.Fields("DC001" & Format(Indice, "000").ToString).Value
                      Next
 
                      ' Each of the first 12 characters of the trimmed code becomes one check box:
@@ -727,43 +727,43 @@ Partial Public Class clsStampaModelloSintetico
                      ' position, e.g. "1001" gives X,,,X,X,X,X,X,X,X,X,X.
                      ScFF(8) = Trim(ScFF(8))
                      For J = 1 To 12
-                        SeqSS(J) = Mid(ScFF(8), J, 1)
-                        If SeqSS(J) = "0" Then
-                           SeqSS(J) = ""
+                        CFQUADRO3(J) = Mid(ScFF(8), J, 1)
+                        If CFQUADRO3(J) = "0" Then
+                           CFQUADRO3(J) = ""
                         Else
-                           SeqSS(J) = "X"
+                           CFQUADRO3(J) = "X"
                         End If
                      Next
 
                      ScFF(36) = Trim(ScFF(36))
                      For J = 1 To 12
-                        SeqSSPF(J) = Mid(ScFF(36), J, 1)
-                        If SeqSSPF(J) = "0" Then
-                           SeqSSPF(J) = ""
+                        CFQUADRO4(J) = Mid(ScFF(36), J, 1)
+                        If CFQUADRO4(J) = "0" Then
+                           CFQUADRO4(J) = ""
                         Else
-                           SeqSSPF(J) = "X"
+                           CFQUADRO4(J) = "X"
                         End If
                      Next
 
 
                      ScFF(38) = Trim(ScFF(38))
                      For J = 1 To 12
-                        SeqSSO(J) = Mid(ScFF(38), J, 1)
-                        If SeqSSO(J) = "0" Then
-                           SeqSSO(J) = ""
+                        CFQUADRO5(J) = Mid(ScFF(38), J, 1)
+                        If CFQUADRO5(J) = "0" Then
+                           CFQUADRO5(J) = ""
                         Else
-                           SeqSSO(J) = "X"
+                           CFQUADRO5(J) = "X"
                         End If
                      Next
 
 
                      ScFF(46) = Trim(ScFF(46))
                      For J = 1 To 12
-                        SeqSSASD(J) = Mid(ScFF(46), J, 1)
-                        If SeqSSASD(J) = "0" Then
-                           SeqSSASD(J) = ""
+                        CFQUADRO6(J) = Mid(ScFF(46), J, 1)
+                        If CFQUADRO6(J) = "0" Then
+                           CFQUADRO6(J) = ""
                         Else
-                           SeqSSASD(J) = "X"
+                           CFQUADRO6(J) = "X"
                         End If
                      Next
 
@@ -773,15 +773,15 @@ Partial Public Class clsStampaModelloSintetico
                      NRigFF.Open("SELECT * FROM G3 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
 
                      If NRigFF.EOF = False Then
-                        For eea = 801 To 813
-                           ScFF(eea) = NRigFF.Fields("DF001" & Format(eea, "000").ToString).Value
+                        For Indice = 801 To 813
+                           ScFF(Indice) = NRigFF.Fields("DF001" & Format(Indice, "000").ToString).Value
                         Next
                         ScFF(920) = NRigFF.Fields("DF001920").Value
                      End If
                      NRigFF.Close()
                      NRigFF = Nothing
 
-                     CreaFoglio4(ScFF, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value, SeqSS, SeqSSPF, SeqSSO, SeqSSASD)
+                     CreaFoglio4(ScFF, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value, CFQUADRO3, CFQUADRO4, CFQUADRO5, CFQUADRO6)
                   End If
 
 
@@ -829,157 +829,157 @@ Partial Public Class clsStampaModelloSintetico
                   ControllaPersonale = True
 
                   ' Cleared per row so unread gaps such as 22 to 28 and 74 to 100 stay empty.
-                  SvuotaCampi(REDTP3, 1, 138)
+                  SvuotaCampi(QuadroH, 1, 138)
 
                   i = 1
 
-                  REDTP3(i) = TbGruppo1.Fields("AU001001").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001001").Value
 
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001002").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001002").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001003").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001003").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001004").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001004").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001005").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001005").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001006").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001006").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001007").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001007").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001008").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001008").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001009").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001009").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001010").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001010").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001011").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001011").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001012").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001012").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001013").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001013").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001014").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001014").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001015").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001015").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001016").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001016").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001017").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001017").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001018").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001018").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001019").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001019").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001020").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001020").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001021").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001021").Value
 
                   i = i + 1
 
-                  ' Only the index matters: each REDTP3 slot equals the AU001 field suffix. The
+                  ' Only the index matters: each QuadroH slot equals the AU001 field suffix. The
                   ' increments just before a jump have no effect. Gaps such as slots 22 to 28 stay
                   ' empty after the clear at the top of the loop.
                   i = 29
-                  REDTP3(i) = TbGruppo1.Fields("AU001029").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001029").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001030").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001030").Value
                   i = i + 1
                   i = 32
-                  REDTP3(i) = TbGruppo1.Fields("AU001032").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001032").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001033").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001033").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001034").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001034").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001035").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001035").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001036").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001036").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001037").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001037").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001038").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001038").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001039").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001039").Value
                   i = i + 1
                   i = 41
-                  REDTP3(i) = TbGruppo1.Fields("AU001041").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001041").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001042").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001042").Value
                   i = i + 1
                   i = 52
-                  REDTP3(i) = TbGruppo1.Fields("AU001052").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001052").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001053").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001053").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001054").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001054").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001055").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001055").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001056").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001056").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001057").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001057").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001058").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001058").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001059").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001059").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001060").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001060").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001061").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001061").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001062").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001062").Value
 
                   i = i + 1
                   i = 71
-                  REDTP3(i) = TbGruppo1.Fields("AU001071").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001071").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001072").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001072").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001073").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001073").Value
                   i = i + 1
 
 
                   i = 101
-                  REDTP3(i) = TbGruppo1.Fields("AU001101").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001101").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001102").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001102").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001103").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001103").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001104").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001104").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001105").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001105").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001106").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001106").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001107").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001107").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001108").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001108").Value
 
                   i = i + 1
 
                   i = 131
-                  REDTP3(i) = TbGruppo1.Fields("AU001131").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001131").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001132").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001132").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001133").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001133").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001134").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001134").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001135").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001135").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001136").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001136").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001137").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001137").Value
                   i = i + 1
-                  REDTP3(i) = TbGruppo1.Fields("AU001138").Value
+                  QuadroH(i) = TbGruppo1.Fields("AU001138").Value
                   i = i + 1
 
 
-                  CreaFoglio6(REDTP3, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value)
+                  CreaFoglio6(QuadroH, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value)
 
                   TbGruppo1.MoveNext()
                Loop
