@@ -13,7 +13,7 @@ Partial Public Class clsStampaModelloOrdinario
     ''' </summary>
     Public Sub CreaFoglio10(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String)
         Dim oPDF As PDFCreatorPilotLib.PDFDocument4 = New PDFCreatorPilotLib.PDFDocument4Class()
-        Dim idText As Integer
+        Dim FontId As Integer
         Dim k As Short = 0
         Dim Modulo1 As String = ""
         Dim Modulo2 As String = ""
@@ -25,10 +25,10 @@ Partial Public Class clsStampaModelloOrdinario
         oPDF.Open(PathModelli & "\10.pdf", "")
 
         'Apro il Font
-        idText = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
+        FontId = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
         ' Lucida Console is monospaced, so strings padded to a fixed character count by
         ' FormattaADestra end at the same x. This keeps amounts right-aligned inside their boxes.
-        oPDF.UseFont(idText, 8)
+        oPDF.UseFont(FontId, 8)
 
         'Scrivo il CF Azienda
         oPDF.ShowTextAt(128, 27, CF)
@@ -127,7 +127,7 @@ Partial Public Class clsStampaModelloOrdinario
     ''' </summary>
     Public Sub CreaFoglio11(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String)
         Dim oPDF As PDFCreatorPilotLib.PDFDocument4 = New PDFCreatorPilotLib.PDFDocument4Class()
-        Dim idText As Integer
+        Dim FontId As Integer
         Dim k As Short = 0
         Dim Modulo1 As String = ""
         Dim Modulo2 As String = ""
@@ -137,8 +137,8 @@ Partial Public Class clsStampaModelloOrdinario
         oPDF.Open(PathModelli & "\11.pdf", "")
 
         'Apro il Font
-        idText = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
-        oPDF.UseFont(idText, 8)
+        FontId = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
+        oPDF.UseFont(FontId, 8)
 
         'Scrivo il CF Azienda
         oPDF.ShowTextAt(128, 27, CF)
@@ -228,7 +228,7 @@ Partial Public Class clsStampaModelloOrdinario
     ''' </summary>
     Friend Shared Function FoglioH(ByVal Modello As String, ByVal Dato() As String, ByVal MODULO As String, ByVal CF As String) As PDFCreatorPilotLib.PDFDocument4
         Dim oPDF As PDFCreatorPilotLib.PDFDocument4 = New PDFCreatorPilotLib.PDFDocument4Class()
-        Dim idText As Integer
+        Dim FontId As Integer
         Dim k As Short = 0
         Dim Modulo1 As String = ""
         Dim Modulo2 As String = ""
@@ -238,8 +238,8 @@ Partial Public Class clsStampaModelloOrdinario
         oPDF.Open(Modello, "")
 
         'Apro il Font
-        idText = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
-        oPDF.UseFont(idText, 8)
+        FontId = oPDF.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
+        oPDF.UseFont(FontId, 8)
 
         'Scrivo il CF Azienda
         oPDF.ShowTextAt(128, 27, CF)

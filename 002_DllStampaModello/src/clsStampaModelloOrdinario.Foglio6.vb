@@ -8,10 +8,10 @@ Partial Public Class clsStampaModelloOrdinario
         Dim PDF6 As PDFDocument4
         Dim curFont As Integer
         Dim Col As Short
-        Dim col1 As String
-        Dim Col2 As String
-        col1 = ""
-        Col2 = ""
+        Dim Modulo1 As String
+        Dim Modulo2 As String
+        Modulo1 = ""
+        Modulo2 = ""
         PDF6 = New PDFDocument4
 
         PDF6.SetLicenseData("LICENSE_USER", "LICENSE_KEY")
@@ -29,13 +29,13 @@ Partial Public Class clsStampaModelloOrdinario
         ' The module number goes one digit per box. A single digit lands in the right-hand box,
         ' and a value longer than two characters prints nothing.
         If Len(MODULO) = 2 Then
-            col1 = Mid(MODULO, 1, 1)
-            Col2 = Mid(MODULO, 2, 1)
-            PDF6.ShowTextAt(544, 27, col1)
-            PDF6.ShowTextAt(560, 27, Col2)
+            Modulo1 = Mid(MODULO, 1, 1)
+            Modulo2 = Mid(MODULO, 2, 1)
+            PDF6.ShowTextAt(544, 27, Modulo1)
+            PDF6.ShowTextAt(560, 27, Modulo2)
         ElseIf Len(MODULO) = 1 Then
-            col1 = Mid(MODULO, 1, 1)
-            PDF6.ShowTextAt(560, 27, col1)
+            Modulo1 = Mid(MODULO, 1, 1)
+            PDF6.ShowTextAt(560, 27, Modulo1)
         End If
 
 

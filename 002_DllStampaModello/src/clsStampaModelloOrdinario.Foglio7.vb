@@ -15,10 +15,10 @@ Partial Public Class clsStampaModelloOrdinario
     Public Sub CreaFoglio7(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String, ByVal DatoG() As String) ' CASELLE PROGRESSIVO E CODICE MODULO - NON FILTRATA
 
         Dim DatiTXT As New PDFCreatorPilotLib.PDFDocument4
-        Dim Fine As Integer
+        Dim FontId As Integer
         Dim j As Short
-        Dim PROG1 As String = ""
-        Dim PROG2 As String = ""
+        Dim Modulo1 As String = ""
+        Dim Modulo2 As String = ""
 
         DatiTXT.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")
         ' PathModelli must already point to the folder holding the blank 7.pdf template.
@@ -26,9 +26,9 @@ Partial Public Class clsStampaModelloOrdinario
 
         ' Lucida Console is fixed-width, so padded strings of the same length end at the same x. A
         ' proportional font would break the right alignment of the amounts.
-        Fine = DatiTXT.AddFont("Lucida Console", False, False, False, False, CType(1, PDFCreatorPilotLib.fontCharset))
+        FontId = DatiTXT.AddFont("Lucida Console", False, False, False, False, PDFCreatorPilotLib.fontCharset.DEFAULT_CHARSET)
 
-        DatiTXT.UseFont(Fine, 8)
+        DatiTXT.UseFont(FontId, 8)
 
 
         DatiTXT.ShowTextAt(128, 27, CF)
@@ -37,13 +37,13 @@ Partial Public Class clsStampaModelloOrdinario
         ' units digit. "12" fills both boxes. An empty module number, or one longer than two
         ' characters, prints nothing.
         If Len(MODULO) = 2 Then
-            PROG1 = Mid(MODULO, 1, 1)
-            PROG2 = Mid(MODULO, 2, 1)
-            DatiTXT.ShowTextAt(544, 27, PROG1)
-            DatiTXT.ShowTextAt(560, 27, PROG2)
+            Modulo1 = Mid(MODULO, 1, 1)
+            Modulo2 = Mid(MODULO, 2, 1)
+            DatiTXT.ShowTextAt(544, 27, Modulo1)
+            DatiTXT.ShowTextAt(560, 27, Modulo2)
         ElseIf Len(MODULO) = 1 Then
-            PROG1 = Mid(MODULO, 1, 1)
-            DatiTXT.ShowTextAt(560, 27, PROG1)
+            Modulo1 = Mid(MODULO, 1, 1)
+            DatiTXT.ShowTextAt(560, 27, Modulo1)
         End If
 
         ' *****************************ERRORE IVA 704******************************

@@ -27,10 +27,10 @@ DatoG4() As String)
         Dim Doc As PDFCreatorPilotLib.PDFDocument4
         Dim MyFontId As Integer, i As Short
 
-        Dim CASELLA As String, MODELLO As String
+        Dim Modulo1 As String, Modulo2 As String
 
-        CASELLA = ""
-        MODELLO = ""
+        Modulo1 = ""
+        Modulo2 = ""
 
         Doc = New PDFDocument4
         Doc.SetLicenseData("<LICENSE_NAME>", "<LICENSE_KEY>")
@@ -43,16 +43,16 @@ DatoG4() As String)
         ' A two-character module is split across two boxes. A single character goes in the
         ' right-hand box. Any other length prints nothing.
         If Len(MODULO) = 2 Then
-            CASELLA = Mid(MODULO, 1, 1)
-            MODELLO = Mid(MODULO, 2, 1)
+            Modulo1 = Mid(MODULO, 1, 1)
+            Modulo2 = Mid(MODULO, 2, 1)
 
-            Doc.ShowTextAt(544, 27, CASELLA)
-            Doc.ShowTextAt(560, 27, MODELLO)
+            Doc.ShowTextAt(544, 27, Modulo1)
+            Doc.ShowTextAt(560, 27, Modulo2)
 
         ElseIf Len(MODULO) = 1 Then
-            CASELLA = Mid(MODULO, 1, 1)
+            Modulo1 = Mid(MODULO, 1, 1)
 
-            Doc.ShowTextAt(560, 27, CASELLA)
+            Doc.ShowTextAt(560, 27, Modulo1)
         End If
 
         'DATI PRIMA PAGINA

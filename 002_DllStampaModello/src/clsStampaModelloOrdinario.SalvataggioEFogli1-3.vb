@@ -8,10 +8,8 @@ Partial Public Class clsStampaModelloOrdinario
 
 
     Public Sub StampaDefinitivamente(Optional ByVal NomeFile As String = "", Optional ByVal CartellaDestinazioneSingoliFile As String = "", Optional ByVal StampaSingola As Boolean = False)
-Dim Oggetto As New Process
 Dim Desktop As String
 Dim Progressivo As Integer
-Dim PathNomeFile As String
 Dim PathNomeFile2 As String
 Dim AppoggioNome As String
 
@@ -46,7 +44,6 @@ Do While File.Exists(NomeFile) ' se il nome file esiste, accodo il progressivo
     AppoggioNome = Path.GetFileName(PathNomeFile2)
     ' Replace drops every ".pdf" in the name, case-sensitively, not only the extension.
     AppoggioNome = Replace(AppoggioNome, ".pdf", "")
-    PathNomeFile = Path.GetDirectoryName(PathNomeFile2) & "\"
     NomeFile = Path.GetDirectoryName(PathNomeFile2) & "\" & AppoggioNome & "- Copia" & "(" & Progressivo & ")" & ".pdf"
     Progressivo = Progressivo + 1
 Loop
@@ -97,7 +94,7 @@ Private Sub SalvaFile(ByVal FileP As PDFDocument4)
 
 Dim NomeFileSalvataggio As String = ""
 Dim Riga As New ListViewItem()
-Dim l1 As New ListViewItem.ListViewSubItem
+Dim Posizione As New ListViewItem.ListViewSubItem
 '***********************
 On Error GoTo Errore
 
@@ -122,11 +119,11 @@ If Not File.Exists(NomeFileSalvataggio) Then Exit Sub
 Riga = New ListViewItem()
 Riga.Text = NomeFileSalvataggio
 
-l1 = New ListViewItem.ListViewSubItem
+Posizione = New ListViewItem.ListViewSubItem
 ' Sub-item holds the page's position, padded to three digits: the first page gets 000, the twelfth
 ' 011.
-l1.Text = Format(FrmL.lstvLista.Items.Count, "000")
-Riga.SubItems.Add(l1)
+Posizione.Text = Format(FrmL.lstvLista.Items.Count, "000")
+Riga.SubItems.Add(Posizione)
 FrmL.lstvLista.Items.Add(Riga)
 
 Do While Not File.Exists(NomeFileSalvataggio)

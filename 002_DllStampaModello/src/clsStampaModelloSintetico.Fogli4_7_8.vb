@@ -14,8 +14,8 @@ Partial Public Class clsStampaModelloSintetico
         Dim k As Short
         Dim PDFDOC As New PDFDocument4
         Dim IFont As Integer
-        Dim Opzione1 As String = ""
-        Dim Opzione2 As String = ""
+        Dim Modulo1 As String = ""
+        Dim Modulo2 As String = ""
 
 
         'Apro il template
@@ -31,13 +31,13 @@ Partial Public Class clsStampaModelloSintetico
         ' A two-character MODULO fills both option boxes. A single character goes in the
         ' right-hand box at 560. Any other length prints nothing.
         If Len(MODULO) = 2 Then
-            Opzione1 = Mid(MODULO, 1, 1)
-            Opzione2 = Mid(MODULO, 2, 1)
-            PDFDOC.ShowTextAt(544, 27, Opzione1)
-            PDFDOC.ShowTextAt(560, 27, Opzione2)
+            Modulo1 = Mid(MODULO, 1, 1)
+            Modulo2 = Mid(MODULO, 2, 1)
+            PDFDOC.ShowTextAt(544, 27, Modulo1)
+            PDFDOC.ShowTextAt(560, 27, Modulo2)
         ElseIf Len(MODULO) = 1 Then
-            Opzione1 = Mid(MODULO, 1, 1)
-            PDFDOC.ShowTextAt(560, 27, Opzione1)
+            Modulo1 = Mid(MODULO, 1, 1)
+            PDFDOC.ShowTextAt(560, 27, Modulo1)
         End If
 
         PDFDOC.ShowTextAt(126, 76, Dato(1)) 'cod mec
@@ -237,7 +237,6 @@ Partial Public Class clsStampaModelloSintetico
 
         Dim PDFDoc As New PDFDocument4
         Dim IFont As Integer = 0
-        Dim Opzione1 As String = "", Opzione2 As String = ""
 
         ' With an empty Dato(1) no sheet 7 is opened or saved.
         If Len(Dato(1)) = 0 Then Exit Sub
@@ -274,7 +273,6 @@ Partial Public Class clsStampaModelloSintetico
 
         Dim PDFDoc As New PDFDocument4
         Dim IFont As Integer = 0
-        Dim Opzione1 As String = "", Opzione2 As String = ""
         Dim k As Integer, Z As Short
 
         PDFDoc.SetLicenseData("YOUR_LICENSE_NAME", "YOUR_LICENSE_KEY")

@@ -9,8 +9,8 @@ Partial Public Class clsStampaModelloSintetico
     Public Sub CreaFoglio2(ByVal Dato() As String, ByVal PROGRESSIVO As String, ByVal MODULO As String, ByVal CF As String)
         Dim myObj As PDFCreatorPilotLib.PDFDocument4 = New PDFCreatorPilotLib.PDFDocument4Class
         Dim IdFont As Integer
-        Dim A1 As String = ""
-        Dim A2 As String = ""
+        Dim Modulo1 As String = ""
+        Dim Modulo2 As String = ""
 
 
         myObj.SetLicenseData("LICENSE_NAME", "LICENSE_KEY")
@@ -27,15 +27,15 @@ Partial Public Class clsStampaModelloSintetico
         If (Len(MODULO) = 2) Then
             ' A two-character MODULO fills both sheet-number cells ("12" puts "1" at 544 and "2"
             ' at 560). Any other length except one leaves the cells empty.
-            A1 = Mid(MODULO, 1, 1)
-            A2 = Mid(MODULO, 2, 1)
-            myObj.ShowTextAt(544, 27, A1)
-            myObj.ShowTextAt(560, 27, A2)
+            Modulo1 = Mid(MODULO, 1, 1)
+            Modulo2 = Mid(MODULO, 2, 1)
+            myObj.ShowTextAt(544, 27, Modulo1)
+            myObj.ShowTextAt(560, 27, Modulo2)
         ElseIf (Len(MODULO) = 1) Then
             ' A single character goes into the right-hand cell only, so "7" lines up under the
             ' units digit of a two-digit number.
-            A1 = Mid(MODULO, 1, 1)
-            myObj.ShowTextAt(560, 27, A1)
+            Modulo1 = Mid(MODULO, 1, 1)
+            myObj.ShowTextAt(560, 27, Modulo1)
         End If
 
         '4) Intestatari fatture pervenute:  (dal n. 1 al n. 4)

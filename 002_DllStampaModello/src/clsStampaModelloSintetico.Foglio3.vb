@@ -13,8 +13,8 @@ Partial Public Class clsStampaModelloSintetico
         Dim pdfDocument As PDFDocument4 = New PDFDocument4Class
         Dim FontId As Integer
         Dim y As Short
-        Dim V As String = ""
-        Dim N As String = ""
+        Dim Modulo1 As String = ""
+        Dim Modulo2 As String = ""
 
         pdfDocument.SetLicenseData("LICENSE_NAME", "LICENSE_KEY")
 
@@ -29,13 +29,13 @@ Partial Public Class clsStampaModelloSintetico
         pdfDocument.ShowTextAt(128, 27, CF)
         'MODULO--------------------------------------------------
         If Len(MODULO) = 2 Then
-            V = Mid(MODULO, 1, 1)
-            N = Mid(MODULO, 2, 1)
-            pdfDocument.ShowTextAt(544, 27, V)
-            pdfDocument.ShowTextAt(560, 27, N)
+            Modulo1 = Mid(MODULO, 1, 1)
+            Modulo2 = Mid(MODULO, 2, 1)
+            pdfDocument.ShowTextAt(544, 27, Modulo1)
+            pdfDocument.ShowTextAt(560, 27, Modulo2)
         ElseIf Len(MODULO) = 1 Then
-            V = Mid(MODULO, 1, 1)
-            pdfDocument.ShowTextAt(560, 27, V)
+            Modulo1 = Mid(MODULO, 1, 1)
+            pdfDocument.ShowTextAt(560, 27, Modulo1)
         End If
 
         pdfDocument.ShowTextAt(135, 90, FormattaADestra(Dato(451), 8, 2))

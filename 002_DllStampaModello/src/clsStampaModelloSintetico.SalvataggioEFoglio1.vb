@@ -12,7 +12,6 @@ Partial Public Class clsStampaModelloSintetico
     Optional ByVal CartellaDestinazioneSingoliFile As String = "", Optional ByVal StampaSingola As Boolean = False)
 
         On Error GoTo chiudi
-        Dim shL As New Process
         Dim thisDesktop As String, NrFile As Integer = 1
         Dim NewNomeFile As String = ""
         Dim CartellaFile As String
@@ -86,8 +85,8 @@ chiudi:
 
     Private Sub SalvaFile(ByVal FileP As PDFDocument4)
         Dim NFile As String = ""
-        Dim New1 As New ListViewItem
-        Dim New2 As New ListViewItem.ListViewSubItem
+        Dim Riga As New ListViewItem
+        Dim Posizione As New ListViewItem.ListViewSubItem
 
         On Error GoTo chiudi
         ' The timestamp with its separators stripped becomes the file name. For example,
@@ -108,12 +107,12 @@ chiudi:
         FileP.SaveToFile(NFile, False)
         ' A page that could not be saved is neither listed nor waited for.
         If File.Exists(NFile) = False Then Exit Sub
-        New1.Text = NFile
+        Riga.Text = NFile
         ' The count before the add gives each item its position, zero-padded: "000", "001", and so
         ' on.
-        New2.Text = Format(FrmL.lstvLista.Items.Count, "000")
-        New1.SubItems.Add(New2)
-        FrmL.lstvLista.Items.Add(New1)
+        Posizione.Text = Format(FrmL.lstvLista.Items.Count, "000")
+        Riga.SubItems.Add(Posizione)
+        FrmL.lstvLista.Items.Add(Riga)
 
         ' Wait until the saved page is visible on disk before moving on.
         Do While File.Exists(NFile) = False
@@ -164,12 +163,12 @@ chiudi:
     Public Sub CreaFoglio1(ByVal Dato() As String)
 
         Dim PDF As PDFDocument4 = New PDFDocument4Class
-        Dim ID As Integer
+        Dim FontId As Integer
 
         PDF.SetLicenseData("LICENSE_NAME", "LICENSE_KEY")
         PDF.Open(PathModelli & "\1.pdf", "")
-        ID = PDF.AddFont("Lucida Console", False, False, False, False, fontCharset.Default_Charset)
-        PDF.UseFont(ID, 8)
+        FontId = PDF.AddFont("Lucida Console", False, False, False, False, fontCharset.DEFAULT_CHARSET)
+        PDF.UseFont(FontId, 8)
         PDF.ShowTextAt(475, 73, Dato(0))
         PDF.ShowTextAt(127, 146, Dato(1))
         PDF.ShowTextAt(270, 146, Dato(2))
