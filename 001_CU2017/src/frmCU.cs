@@ -88,7 +88,7 @@ namespace CU2017
         private void udNModuliH_ValueChanged(object sender, EventArgs e)
         {
             SvuotaCampiGH(false, true);
-            // The flag order mirrors line 22: here H is reloaded with its count and G gets 0.
+            // The flags mirror udNModuliG_ValueChanged: here H is reloaded with its count and G gets 0.
             RiempiDatiHG(ProgressivoCU, true, udNModuliH.Value, false, 0L);
             RiempiCampiGH();
         }
@@ -119,7 +119,7 @@ namespace CU2017
         private void cmdHelpAnnotazioni_Click(object sender, EventArgs e)
         {
             // Build the lookup on annotation codes before showing it modally.
-            My.MyProject.Forms.frmRicerca.CortruisciRicerca("_TCANNOTAZIONI", "");
+            My.MyProject.Forms.frmRicerca.CostruisciRicerca("_TCANNOTAZIONI", "");
             My.MyProject.Forms.frmRicerca.ShowDialog();
         }
 

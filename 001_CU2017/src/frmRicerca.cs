@@ -27,7 +27,7 @@ namespace CU2017
         /// Reads the rows of tabella, with filtro, a condition on its columns written by the
         /// calling code, as the WHERE clause when it is not empty.
         /// </summary>
-        public void CortruisciRicerca(string tabella, string filtro)
+        public void CostruisciRicerca(string tabella, string filtro)
         {
             ADODB.Connection connessione = Dati.ApriConnessione();
             dgvRicerca.DataSource = Dati.Tabella(Dati.Esegui(connessione, "SELECT * FROM " + tabella + (filtro == "" ? "" : " WHERE " + filtro)));

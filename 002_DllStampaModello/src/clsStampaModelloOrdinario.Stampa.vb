@@ -18,7 +18,7 @@ Partial Public Class clsStampaModelloOrdinario
     ''' marker file exists. Returns False only when ControllaEsistenzaModelli reports that the
     ''' models are missing. Runtime errors go to Gest.
     ''' </summary>
-    Public Function IniziaStampa(ByVal Path As String, ByVal Idc As String, ByVal ConnnessioneVista As String, ByVal CodiceAzienda As String, ByVal Progressivo As Long, ByVal CampoDOrdinamento As String, ByVal CampoOrdinamentoDaStampare As String) As Boolean
+    Public Function IniziaStampa(ByVal Path As String, ByVal Idc As String, ByVal ConnessioneVista As String, ByVal CodiceAzienda As String, ByVal Progressivo As Long, ByVal CampoDOrdinamento As String, ByVal CampoOrdinamentoDaStampare As String) As Boolean
 
         IniziaStampa = True
 
@@ -73,7 +73,7 @@ Partial Public Class clsStampaModelloOrdinario
         PathModelli = Path     'variabile pubblica
         IDs = Idc
 
-        ApriDataBase(ConnnessioneVista)
+        ApriDataBase(ConnessioneVista)
 
         ' When the model check fails, nothing is printed and the function returns False; the
         ' database is still closed below.
@@ -90,9 +90,9 @@ Partial Public Class clsStampaModelloOrdinario
 
             ' Zero means no single-recipient filter; any other value restricts table D to that
             ' PROGRESSIVO.
-            FiltroSingoloprogessivo = ""
+            FiltroSingoloProgressivo = ""
             If Progressivo <> 0 Then
-                FiltroSingoloprogessivo = " AND PROGRESSIVO=" & Progressivo & " "
+                FiltroSingoloProgressivo = " AND PROGRESSIVO=" & Progressivo & " "
             End If
 
 
@@ -409,7 +409,7 @@ Partial Public Class clsStampaModelloOrdinario
 
                 ' Recipients are read in the order of the chosen field. ID is concatenated
                 ' unquoted, which is why a non-numeric Idc was replaced with "0".
-                DC1Recordset.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloprogessivo & FiltroG1AppoggioRecordset & " ORDER BY " & CampoDOrdinamento, Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+                DC1Recordset.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & FiltroG1AppoggioRecordset & " ORDER BY " & CampoDOrdinamento, Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
                 Do While DC1Recordset.EOF = False
 

@@ -20,7 +20,7 @@ Partial Public Class clsStampaModelloOrdinario
     Dim TELAZ As String
     Dim EMAILAZ As String
     Dim CFINTERMEDIARIO As String
-    Dim FiltroSingoloprogessivo As String
+    Dim FiltroSingoloProgressivo As String
     Dim Pagine As Long
     Dim frmProg As New frmProgresso
     Dim FIRMA As String

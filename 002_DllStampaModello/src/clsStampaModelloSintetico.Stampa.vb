@@ -7,7 +7,7 @@ Imports PDFCreatorPilotLib
 Partial Public Class clsStampaModelloSintetico
 
 
-   Public Function IniziaStampa(ByVal Path As String, ByVal Idc As String, ByVal ConnnessioneVista As String, ByVal CodiceAzienda As String, ByVal Progressivo As Long _
+   Public Function IniziaStampa(ByVal Path As String, ByVal Idc As String, ByVal ConnessioneVista As String, ByVal CodiceAzienda As String, ByVal Progressivo As Long _
                                 , ByVal CampoDOrdinamento As String, ByVal CampoOrdinamentoDaStampare As String) As Boolean
       ' Set first so the error handler has a defined return value. It is replaced by the template
       ' check below.
@@ -85,7 +85,7 @@ Partial Public Class clsStampaModelloSintetico
 
       ' Base is opened for both branches and closed at the end of the method, so every call opens
       ' its own connection.
-      ApriDataBase(ConnnessioneVista)
+      ApriDataBase(ConnessioneVista)
       ' The result of the template check becomes the return value. False skips the database branch
       ' below.
       IniziaStampa = ControllaEsistenzaModelli(Path)
@@ -171,9 +171,9 @@ Partial Public Class clsStampaModelloSintetico
 
             ' Zero prints every recipient. Any other value limits table D to that single
             ' progressive number.
-            FiltroSingoloprogessivo = ""
+            FiltroSingoloProgressivo = ""
             If Progressivo <> 0 Then
-               FiltroSingoloprogessivo = " AND PROGRESSIVO=" & Progressivo & " "
+               FiltroSingoloProgressivo = " AND PROGRESSIVO=" & Progressivo & " "
             End If
 
             Cursor.Current = Cursors.WaitCursor
@@ -276,7 +276,7 @@ Partial Public Class clsStampaModelloSintetico
                filtroOrdinamentoDaStampare = " AND " & CampoDOrdinamento & "='" & Replace(CampoOrdinamentoDaStampare, "'", "''") & "'"
             End If
 
-            TbPrincipale.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloprogessivo & filtroOrdinamentoDaStampare &
+            TbPrincipale.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & filtroOrdinamentoDaStampare &
                               " ORDER BY " & CampoDOrdinamento & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             Do While TbPrincipale.EOF = False
                SvuotaCampi(S, 0, 37)

@@ -15,7 +15,7 @@ Partial Public Class clsStampaModelloSintetico
     Private CFAZ(16) As String, CFSPEZZATO(16) As String, CFAZINTERO As String
     Private DENOMINAZIONEAZ As String, NOMEAZ As String, TELAZ As String, EMAILAZ As String
     Private CFINTERMEDIARIO As String
-    Private FiltroSingoloprogessivo As String
+    Private FiltroSingoloProgressivo As String
     Private Pagine As Long
     Private frmProg As New frmProgresso()
     Private FIRMA As String
