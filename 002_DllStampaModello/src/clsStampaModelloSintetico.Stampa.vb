@@ -72,8 +72,8 @@ Partial Public Class clsStampaModelloSintetico
       DATAFIRMA = ""
       Dim TbPrincipale As New Recordset
       Dim TbGruppo1 As New Recordset
-      Dim NRig As New Recordset
-      Dim NRigFF As New Recordset
+      Dim TbGruppo2 As New Recordset
+      Dim TbGruppo3 As New Recordset
       Dim ControllaPersonale As Boolean
 
       FrmL.lstvLista.Items.Clear()
@@ -481,66 +481,66 @@ Partial Public Class clsStampaModelloSintetico
 
                   ' One G2 row per recipient and module. Without it, sheets 3 and 4 are not
                   ' produced for this module, while sheet 5 still is.
-                  NRig = New Recordset
-                  NRig.Open("SELECT * FROM G2 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
-                  If NRig.EOF = False Then
+                  TbGruppo2 = New Recordset
+                  TbGruppo2.Open("SELECT * FROM G2 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+                  If TbGruppo2.EOF = False Then
 
                      For Indice = 511 To 514
-                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
+                        Sc(Indice) = TbGruppo2.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
 
                      For Indice = 531 To 536
-                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
+                        Sc(Indice) = TbGruppo2.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
                      For Indice = 538 To 546
-                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
+                        Sc(Indice) = TbGruppo2.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
                      For Indice = 561 To 564
-                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
+                        Sc(Indice) = TbGruppo2.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
                      For Indice = 571 To 584
-                        Sc(Indice) = NRig.Fields("DB001" & Format(Indice, "000").ToString).Value
+                        Sc(Indice) = TbGruppo2.Fields("DB001" & Format(Indice, "000").ToString).Value
                      Next
 
                      ' Only a True flag is copied; False leaves the slot empty. The value is
                      ' assigned to a String slot, so it arrives as the text of the Boolean.
-                     If NRig.Fields("DB601001").Value = True Then
-                        H(1) = NRig.Fields("DB601001").Value
+                     If TbGruppo2.Fields("DB601001").Value = True Then
+                        H(1) = TbGruppo2.Fields("DB601001").Value
                      End If
-                     H(2) = NRig.Fields("DB601004").Value
-                     H(3) = NRig.Fields("DB601005").Value
+                     H(2) = TbGruppo2.Fields("DB601004").Value
+                     H(3) = TbGruppo2.Fields("DB601005").Value
 
 
                      ' The letter code becomes a mark in one of separate slots. Any other value,
                      ' including null, leaves all of them empty.
-                     Select Case NRig.Fields("DB602001").Value
+                     Select Case TbGruppo2.Fields("DB602001").Value
                         Case "F"
                            H(4) = "X"
                         Case "D"
                            H(5) = "X"
                      End Select
-                     H(6) = NRig.Fields("DB602004").Value
-                     H(7) = NRig.Fields("DB602005").Value
-                     H(8) = NRig.Fields("DB602006").Value
+                     H(6) = TbGruppo2.Fields("DB602004").Value
+                     H(7) = TbGruppo2.Fields("DB602005").Value
+                     H(8) = TbGruppo2.Fields("DB602006").Value
                      ' Text in B07 takes precedence. Otherwise the amount in A07 is copied only
                      ' when it is greater than zero. A null A07 makes CDec raise an error, which
                      ' goes to the handler.
-                     If Len(NRig.Fields("DB602B07").Value) > 0 Then
-                        H(9) = NRig.Fields("DB602B07").Value
+                     If Len(TbGruppo2.Fields("DB602B07").Value) > 0 Then
+                        H(9) = TbGruppo2.Fields("DB602B07").Value
                      Else
-                        If CDec(NRig.Fields("DB602A07").Value) > 0 Then
-                           H(9) = NRig.Fields("DB602A07").Value
+                        If CDec(TbGruppo2.Fields("DB602A07").Value) > 0 Then
+                           H(9) = TbGruppo2.Fields("DB602A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB602008").Value = True Then
-                        H(10) = NRig.Fields("DB602008").Value
+                     If TbGruppo2.Fields("DB602008").Value = True Then
+                        H(10) = TbGruppo2.Fields("DB602008").Value
                      End If
 
-                     Select Case NRig.Fields("DB603001").Value
+                     Select Case TbGruppo2.Fields("DB603001").Value
                         Case "F"
                            H(11) = "X"
                         Case "A"
@@ -548,21 +548,21 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(13) = "X"
                      End Select
-                     H(14) = NRig.Fields("DB603004").Value
-                     H(15) = NRig.Fields("DB603005").Value
-                     H(16) = NRig.Fields("DB603006").Value
-                     If Len(NRig.Fields("DB603B07").Value) > 0 Then
-                        H(17) = NRig.Fields("DB603B07").Value
+                     H(14) = TbGruppo2.Fields("DB603004").Value
+                     H(15) = TbGruppo2.Fields("DB603005").Value
+                     H(16) = TbGruppo2.Fields("DB603006").Value
+                     If Len(TbGruppo2.Fields("DB603B07").Value) > 0 Then
+                        H(17) = TbGruppo2.Fields("DB603B07").Value
                      Else
-                        If CDec(NRig.Fields("DB603A07").Value) > 0 Then
-                           H(17) = NRig.Fields("DB603A07").Value
+                        If CDec(TbGruppo2.Fields("DB603A07").Value) > 0 Then
+                           H(17) = TbGruppo2.Fields("DB603A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB603008").Value = True Then
-                        H(18) = NRig.Fields("DB603008").Value
+                     If TbGruppo2.Fields("DB603008").Value = True Then
+                        H(18) = TbGruppo2.Fields("DB603008").Value
                      End If
 
-                     Select Case NRig.Fields("DB604001").Value
+                     Select Case TbGruppo2.Fields("DB604001").Value
                         Case "F"
                            H(19) = "X"
                         Case "A"
@@ -570,21 +570,21 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(21) = "X"
                      End Select
-                     H(22) = NRig.Fields("DB604004").Value
-                     H(23) = NRig.Fields("DB604005").Value
-                     H(24) = NRig.Fields("DB604006").Value
-                     If Len(NRig.Fields("DB604B07").Value) > 0 Then
-                        H(25) = NRig.Fields("DB604B07").Value
+                     H(22) = TbGruppo2.Fields("DB604004").Value
+                     H(23) = TbGruppo2.Fields("DB604005").Value
+                     H(24) = TbGruppo2.Fields("DB604006").Value
+                     If Len(TbGruppo2.Fields("DB604B07").Value) > 0 Then
+                        H(25) = TbGruppo2.Fields("DB604B07").Value
                      Else
-                        If CDec(NRig.Fields("DB604A07").Value) > 0 Then
-                           H(25) = NRig.Fields("DB604A07").Value
+                        If CDec(TbGruppo2.Fields("DB604A07").Value) > 0 Then
+                           H(25) = TbGruppo2.Fields("DB604A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB604008").Value = True Then
-                        H(26) = NRig.Fields("DB604008").Value
+                     If TbGruppo2.Fields("DB604008").Value = True Then
+                        H(26) = TbGruppo2.Fields("DB604008").Value
                      End If
 
-                     Select Case NRig.Fields("DB605001").Value
+                     Select Case TbGruppo2.Fields("DB605001").Value
                         Case "F"
                            H(27) = "X"
                         Case "A"
@@ -592,22 +592,22 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(29) = "X"
                      End Select
-                     H(30) = NRig.Fields("DB605004").Value
-                     H(31) = NRig.Fields("DB605005").Value
-                     H(32) = NRig.Fields("DB605006").Value
-                     If Len(NRig.Fields("DB605B07").Value) > 0 Then
-                        H(33) = NRig.Fields("DB605B07").Value
+                     H(30) = TbGruppo2.Fields("DB605004").Value
+                     H(31) = TbGruppo2.Fields("DB605005").Value
+                     H(32) = TbGruppo2.Fields("DB605006").Value
+                     If Len(TbGruppo2.Fields("DB605B07").Value) > 0 Then
+                        H(33) = TbGruppo2.Fields("DB605B07").Value
                      Else
-                        If CDec(NRig.Fields("DB605A07").Value) > 0 Then
-                           H(33) = NRig.Fields("DB605A07").Value
+                        If CDec(TbGruppo2.Fields("DB605A07").Value) > 0 Then
+                           H(33) = TbGruppo2.Fields("DB605A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB605008").Value = True Then
-                        H(34) = NRig.Fields("DB605008").Value
+                     If TbGruppo2.Fields("DB605008").Value = True Then
+                        H(34) = TbGruppo2.Fields("DB605008").Value
                      End If
 
 
-                     Select Case NRig.Fields("DB606001").Value
+                     Select Case TbGruppo2.Fields("DB606001").Value
                         Case "F"
                            H(35) = "X"
                         Case "A"
@@ -615,22 +615,22 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(37) = "X"
                      End Select
-                     H(38) = NRig.Fields("DB606004").Value
-                     H(39) = NRig.Fields("DB606005").Value
-                     H(40) = NRig.Fields("DB606006").Value
-                     If Len(NRig.Fields("DB606B07").Value) > 0 Then
-                        H(41) = NRig.Fields("DB606B07").Value
+                     H(38) = TbGruppo2.Fields("DB606004").Value
+                     H(39) = TbGruppo2.Fields("DB606005").Value
+                     H(40) = TbGruppo2.Fields("DB606006").Value
+                     If Len(TbGruppo2.Fields("DB606B07").Value) > 0 Then
+                        H(41) = TbGruppo2.Fields("DB606B07").Value
                      Else
-                        If CDec(NRig.Fields("DB606A07").Value) > 0 Then
-                           H(41) = NRig.Fields("DB606A07").Value
+                        If CDec(TbGruppo2.Fields("DB606A07").Value) > 0 Then
+                           H(41) = TbGruppo2.Fields("DB606A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB606008").Value = True Then
-                        H(42) = NRig.Fields("DB606008").Value
+                     If TbGruppo2.Fields("DB606008").Value = True Then
+                        H(42) = TbGruppo2.Fields("DB606008").Value
                      End If
 
 
-                     Select Case NRig.Fields("DB607001").Value
+                     Select Case TbGruppo2.Fields("DB607001").Value
                         Case "F"
                            H(43) = "X"
                         Case "A"
@@ -638,21 +638,21 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(45) = "X"
                      End Select
-                     H(46) = NRig.Fields("DB607004").Value
-                     H(47) = NRig.Fields("DB607005").Value
-                     H(48) = NRig.Fields("DB607006").Value
-                     If Len(NRig.Fields("DB607B07").Value) > 0 Then
-                        H(49) = NRig.Fields("DB607B07").Value
+                     H(46) = TbGruppo2.Fields("DB607004").Value
+                     H(47) = TbGruppo2.Fields("DB607005").Value
+                     H(48) = TbGruppo2.Fields("DB607006").Value
+                     If Len(TbGruppo2.Fields("DB607B07").Value) > 0 Then
+                        H(49) = TbGruppo2.Fields("DB607B07").Value
                      Else
-                        If CDec(NRig.Fields("DB607A07").Value) > 0 Then
-                           H(49) = NRig.Fields("DB607A07").Value
+                        If CDec(TbGruppo2.Fields("DB607A07").Value) > 0 Then
+                           H(49) = TbGruppo2.Fields("DB607A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB607008").Value = True Then
-                        H(50) = NRig.Fields("DB607008").Value
+                     If TbGruppo2.Fields("DB607008").Value = True Then
+                        H(50) = TbGruppo2.Fields("DB607008").Value
                      End If
 
-                     Select Case NRig.Fields("DB608001").Value
+                     Select Case TbGruppo2.Fields("DB608001").Value
                         Case "F"
                            H(51) = "X"
                         Case "A"
@@ -660,25 +660,25 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(53) = "X"
                      End Select
-                     H(54) = NRig.Fields("DB608004").Value
-                     H(55) = NRig.Fields("DB608005").Value
-                     H(56) = NRig.Fields("DB608006").Value
-                     If Len(NRig.Fields("DB608B07").Value) > 0 Then
-                        H(57) = NRig.Fields("DB608B07").Value
+                     H(54) = TbGruppo2.Fields("DB608004").Value
+                     H(55) = TbGruppo2.Fields("DB608005").Value
+                     H(56) = TbGruppo2.Fields("DB608006").Value
+                     If Len(TbGruppo2.Fields("DB608B07").Value) > 0 Then
+                        H(57) = TbGruppo2.Fields("DB608B07").Value
                      Else
-                        If CDec(NRig.Fields("DB608A07").Value) > 0 Then
-                           H(57) = NRig.Fields("DB608A07").Value
+                        If CDec(TbGruppo2.Fields("DB608A07").Value) > 0 Then
+                           H(57) = TbGruppo2.Fields("DB608A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB608008").Value = True Then
-                        H(58) = NRig.Fields("DB608008").Value
+                     If TbGruppo2.Fields("DB608008").Value = True Then
+                        H(58) = TbGruppo2.Fields("DB608008").Value
                      End If
 
 
                      ' From row 603 onward each row takes eight H slots starting at H(11 + 8 *
                      ' (row - 603)). For example, row 609 starts at 11 + 48 = 59. Row 602 has no
                      ' "A" box, so it uses only H(4) to H(10).
-                     Select Case NRig.Fields("DB609001").Value
+                     Select Case TbGruppo2.Fields("DB609001").Value
                         Case "F"
                            H(59) = "X"
                         Case "A"
@@ -686,20 +686,20 @@ Partial Public Class clsStampaModelloSintetico
                         Case "D"
                            H(61) = "X"
                      End Select
-                     H(62) = NRig.Fields("DB609004").Value
-                     H(63) = NRig.Fields("DB609005").Value
-                     H(64) = NRig.Fields("DB609006").Value
-                     If Len(NRig.Fields("DB609B07").Value) > 0 Then
-                        H(65) = NRig.Fields("DB609B07").Value
+                     H(62) = TbGruppo2.Fields("DB609004").Value
+                     H(63) = TbGruppo2.Fields("DB609005").Value
+                     H(64) = TbGruppo2.Fields("DB609006").Value
+                     If Len(TbGruppo2.Fields("DB609B07").Value) > 0 Then
+                        H(65) = TbGruppo2.Fields("DB609B07").Value
                      Else
-                        If CDec(NRig.Fields("DB609A07").Value) > 0 Then
-                           H(65) = NRig.Fields("DB609A07").Value
+                        If CDec(TbGruppo2.Fields("DB609A07").Value) > 0 Then
+                           H(65) = TbGruppo2.Fields("DB609A07").Value
                         End If
                      End If
-                     If NRig.Fields("DB609008").Value = True Then
-                        H(66) = NRig.Fields("DB609008").Value
+                     If TbGruppo2.Fields("DB609008").Value = True Then
+                        H(66) = TbGruppo2.Fields("DB609008").Value
                      End If
-                     H(67) = NRig.Fields("DB610001").Value
+                     H(67) = TbGruppo2.Fields("DB610001").Value
                      CreaFoglio3(Sc, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value, H)
 
 
@@ -707,18 +707,18 @@ Partial Public Class clsStampaModelloSintetico
                      ' read.
                      For Indice = 1 To 50
                         If Indice = 13 Then
-                           ScFF(Indice) = (NRig.Fields("DC001A13").Value & NRig.Fields("DC001B13").Value)
+                           ScFF(Indice) = (TbGruppo2.Fields("DC001A13").Value & TbGruppo2.Fields("DC001B13").Value)
                         Else
-                           ScFF(Indice) = NRig.Fields("DC001" & Format(Indice, "000").ToString).Value
+                           ScFF(Indice) = TbGruppo2.Fields("DC001" & Format(Indice, "000").ToString).Value
                         End If
                      Next
 
                      For Indice = 52 To 59
-                        ScFF(Indice) = NRig.Fields("DC001" & Format(Indice, "000").ToString).Value
+                        ScFF(Indice) = TbGruppo2.Fields("DC001" & Format(Indice, "000").ToString).Value
                      Next
 
                      For Indice = 71 To 76
-                        ScFF(Indice) = NRig.Fields("DC001" & Format(Indice, "000").ToString).Value
+                        ScFF(Indice) = TbGruppo2.Fields("DC001" & Format(Indice, "000").ToString).Value
                      Next
 
                      ' Each of the first 12 characters of the trimmed code becomes one check box:
@@ -769,39 +769,39 @@ Partial Public Class clsStampaModelloSintetico
 
                      ' G3 is read here for sheet 4 and again below for the notes. If no row
                      ' exists, ScFF 801 to 813 and 920 stay cleared.
-                     NRigFF = New Recordset
-                     NRigFF.Open("SELECT * FROM G3 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+                     TbGruppo3 = New Recordset
+                     TbGruppo3.Open("SELECT * FROM G3 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
 
-                     If NRigFF.EOF = False Then
+                     If TbGruppo3.EOF = False Then
                         For Indice = 801 To 813
-                           ScFF(Indice) = NRigFF.Fields("DF001" & Format(Indice, "000").ToString).Value
+                           ScFF(Indice) = TbGruppo3.Fields("DF001" & Format(Indice, "000").ToString).Value
                         Next
-                        ScFF(920) = NRigFF.Fields("DF001920").Value
+                        ScFF(920) = TbGruppo3.Fields("DF001920").Value
                      End If
-                     NRigFF.Close()
-                     NRigFF = Nothing
+                     TbGruppo3.Close()
+                     TbGruppo3 = Nothing
 
                      CreaFoglio4(ScFF, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value, CFQUADRO3, CFQUADRO4, CFQUADRO5, CFQUADRO6)
                   End If
 
 
-                  NRig.Close()
-                  NRig = Nothing
+                  TbGruppo2.Close()
+                  TbGruppo2 = Nothing
 
-                  NRig = New Recordset
-                  NRig.Open("SELECT * FROM G3 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+                  TbGruppo2 = New Recordset
+                  TbGruppo2.Open("SELECT * FROM G3 WHERE ID=" & Idc & " AND CodiceAz='" & CodiceAzienda & "' AND PROGRESSIVO=" & TbPrincipale.Fields("PROGRESSIVO").Value & " AND MODULO=" & TbGruppo1.Fields("MODULO").Value & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                   ' Empty when there is no G3 row or the notes are null, so sheet 5 always
                   ' receives a value.
                   Annot = ""
-                  If NRig.EOF = False Then
-                     If IsDBNull(NRig.Fields("ANNOTAZIONI").Value) = False Then
-                        Annot = NRig.Fields("ANNOTAZIONI").Value
+                  If TbGruppo2.EOF = False Then
+                     If IsDBNull(TbGruppo2.Fields("ANNOTAZIONI").Value) = False Then
+                        Annot = TbGruppo2.Fields("ANNOTAZIONI").Value
                      Else
                         Annot = ""
                      End If
                   End If
-                  NRig.Close()
-                  NRig = Nothing
+                  TbGruppo2.Close()
+                  TbGruppo2 = Nothing
 
                   ' Sheet 5 is printed for every module, even one with no G2 row.
                   CreaFoglio5(Annot, TbGruppo1.Fields("PROGRESSIVO").Value, TbGruppo1.Fields("MODULO").Value, TbPrincipale.Fields("CF").Value)
