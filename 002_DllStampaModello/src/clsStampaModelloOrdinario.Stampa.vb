@@ -81,7 +81,7 @@ Partial Public Class clsStampaModelloOrdinario
 
         If IniziaStampa = True Then
 
-            Dim FiltroG1AppoggioRecordset As String
+            Dim FiltroOrdinamentoDaStampare As String
 
             'ini variabili 
             For appoggio As Integer = 0 To 16
@@ -189,10 +189,10 @@ Partial Public Class clsStampaModelloOrdinario
 
                 DC1Recordset.Open("SELECT * FROM AB_AZIENDE WHERE CodiceAz='" & CodiceAzienda & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
-                Dim appo As Integer
-                Dim appo1 As Integer
-                Dim appoasc As Integer
-                Dim appover2 As Integer
+                Dim LunghezzaCFAZ As Integer
+                Dim LunghezzaRCFRS As Integer
+                Dim PosizioneCFAZ As Integer
+                Dim PosizioneRCFRS As Integer
                 If DC1Recordset.EOF = False Then
                     ' The whole code is kept for DC1(4) on sheet 1 and C3(1) on each sheet 3.
                     CFAZINTERO = DC1Recordset.Fields("CF").Value
@@ -201,11 +201,11 @@ Partial Public Class clsStampaModelloOrdinario
                     ' 16-character code fills CFAZ(1) to CFAZ(16). CFAZ must have at least as many
                     ' slots as the longest code.
                     If Len(DC1Recordset.Fields("CF").Value) > 0 Then
-                        appo = Len(DC1Recordset.Fields("CF").Value)
-                        For appoasc = 1 To appo
+                        LunghezzaCFAZ = Len(DC1Recordset.Fields("CF").Value)
+                        For PosizioneCFAZ = 1 To LunghezzaCFAZ
 
-                            CFAZ(appoasc) = Mid(DC1Recordset.Fields("CF").Value, appoasc, 1)
-                        Next appoasc
+                            CFAZ(PosizioneCFAZ) = Mid(DC1Recordset.Fields("CF").Value, PosizioneCFAZ, 1)
+                        Next PosizioneCFAZ
                     End If
 
                     ' A natural-person company prints surname and first name; otherwise the
@@ -225,10 +225,10 @@ Partial Public Class clsStampaModelloOrdinario
                     ' The same per-character split for RCFRS into VettoreDC1, which has slots 0 to
                     ' 16.
                     If Len(DC1Recordset.Fields("RCFRS").Value) > 0 Then
-                        appo1 = Len(DC1Recordset.Fields("RCFRS").Value)
-                        For appover2 = 1 To appo1
-                            VettoreDC1(appover2) = Mid(DC1Recordset.Fields("RCFRS").Value, appover2, 1)
-                        Next appover2
+                        LunghezzaRCFRS = Len(DC1Recordset.Fields("RCFRS").Value)
+                        For PosizioneRCFRS = 1 To LunghezzaRCFRS
+                            VettoreDC1(PosizioneRCFRS) = Mid(DC1Recordset.Fields("RCFRS").Value, PosizioneRCFRS, 1)
+                        Next PosizioneRCFRS
                     End If
 
                     CFRAPPRESENTANTE = DC1Recordset.Fields("RCF").Value
@@ -400,16 +400,16 @@ Partial Public Class clsStampaModelloOrdinario
                 ' filter and ORDER BY.
                 CampoDOrdinamento = NomeCampoTabella("D", CampoDOrdinamento)
 
-                FiltroG1AppoggioRecordset = ""
+                FiltroOrdinamentoDaStampare = ""
                 ' An empty value means no filter. A non-empty value already had its quotes doubled
                 ' above.
                 If CampoOrdinamentoDaStampare <> "" Then
-                    FiltroG1AppoggioRecordset = " AND " & CampoDOrdinamento & "='" & CampoOrdinamentoDaStampare & "'"
+                    FiltroOrdinamentoDaStampare = " AND " & CampoDOrdinamento & "='" & CampoOrdinamentoDaStampare & "'"
                 End If
 
                 ' Recipients are read in the order of the chosen field. ID is concatenated
                 ' unquoted, which is why a non-numeric Idc was replaced with "0".
-                DC1Recordset.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & FiltroG1AppoggioRecordset & " ORDER BY " & CampoDOrdinamento, Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+                DC1Recordset.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & FiltroOrdinamentoDaStampare & " ORDER BY " & CampoDOrdinamento, Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
                 Do While DC1Recordset.EOF = False
 

@@ -261,7 +261,7 @@ Partial Public Class clsStampaModelloSintetico
             Cursor.Current = Cursors.WaitCursor
             TbPrincipale = New Recordset
 
-            Dim filtroOrdinamentoDaStampare As String = ""
+            Dim FiltroOrdinamentoDaStampare As String = ""
 
             ' Only a name that matches a column of D (ignoring case and surrounding spaces)
             ' reaches the SQL text, spelled as the column is. An unmatched name yields "", leaving
@@ -273,10 +273,10 @@ Partial Public Class clsStampaModelloSintetico
             ' An empty value means no filter on the sort column. Otherwise, only rows whose sort
             ' column equals it are printed.
             If CampoOrdinamentoDaStampare <> "" Then
-               filtroOrdinamentoDaStampare = " AND " & CampoDOrdinamento & "='" & Replace(CampoOrdinamentoDaStampare, "'", "''") & "'"
+               FiltroOrdinamentoDaStampare = " AND " & CampoDOrdinamento & "='" & Replace(CampoOrdinamentoDaStampare, "'", "''") & "'"
             End If
 
-            TbPrincipale.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & filtroOrdinamentoDaStampare &
+            TbPrincipale.Open("SELECT * FROM D WHERE ID=" & Idc & "  AND CodiceAz='" & CodiceAzienda & "'" & FiltroSingoloProgressivo & FiltroOrdinamentoDaStampare &
                               " ORDER BY " & CampoDOrdinamento & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             Do While TbPrincipale.EOF = False
                SvuotaCampi(S, 0, 37)
