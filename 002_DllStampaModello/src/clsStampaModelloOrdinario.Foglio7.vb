@@ -164,7 +164,7 @@ Partial Public Class clsStampaModelloOrdinario
                 ' implicitly to Boolean, so "True" or "1" becomes "X" and "False" or "0" becomes
                 ' blank. Text that is not Boolean-like throws.
                 Case 1, 10, 18, 26, 34, 42, 50, 58, 66
-                    If Len(DatoG(j)) > CDbl(0) Then
+                    If Len(DatoG(j)) > 0 Then
                         If DatoG(j) <> "X" Then
                             If DatoG(j) Then
                                 DatoG(j) = "X"

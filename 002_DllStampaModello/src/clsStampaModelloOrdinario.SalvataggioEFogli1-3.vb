@@ -111,7 +111,7 @@ NomeFileSalvataggio = Replace(NomeFileSalvataggio, " ", "")
 NomeFileSalvataggio = Trim(NomeFileSalvataggio) & "PDF00.pdf"
 NomeFileSalvataggio = StrTmp & "\" & NomeFileSalvataggio
 If File.Exists(NomeFileSalvataggio) Then
-   Kill((NomeFileSalvataggio))
+   Kill(NomeFileSalvataggio)
 End If
 FileP.SaveToFile(NomeFileSalvataggio, False)
 ' A page that could not be saved is neither listed nor waited for.

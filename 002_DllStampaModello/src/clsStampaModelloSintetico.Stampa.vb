@@ -25,7 +25,6 @@ Partial Public Class clsStampaModelloSintetico
       ' ScFF is indexed by field suffix up to DF001920.
       Dim ScFF(920) As String 'G2
 
-      Dim Sk(1) As String
       Dim H(67) As String
       ' One slot per character of a 12-character code, indexed 1 to 12. Slot 0 is not written.
       Dim CFQUADRO3(12) As String
@@ -37,7 +36,6 @@ Partial Public Class clsStampaModelloSintetico
       Dim QuadroH(138) As String
 
       Dim RCFRS(16) As String
-      Dim NUMMOD(16) As String
 
       Dim CFRAPPRESENTANTE As String
       Dim CODICECARICA As String
@@ -128,7 +126,6 @@ Partial Public Class clsStampaModelloSintetico
          SvuotaCampi(Sq, 0, Sq.Length)
          SvuotaCampi(Sc, 0, Sc.Length)
          SvuotaCampi(ScFF, 0, ScFF.Length)
-         SvuotaCampi(Sk, 0, Sk.Length)
 
          SvuotaCampi(H, 0, H.Length)
 
@@ -163,11 +160,6 @@ Partial Public Class clsStampaModelloSintetico
             Dim X1 As Integer, X2 As Integer
 
             Dim i, Indice As Integer
-
-
-            For J = 0 To 16
-               NUMMOD(J) = ""
-            Next
 
             ' Zero prints every recipient. Any other value limits table D to that single
             ' progressive number.
@@ -381,7 +373,6 @@ Partial Public Class clsStampaModelloSintetico
                   SvuotaCampi(CFQUADRO6, 0, CFQUADRO6.Length)
 
 
-                  SvuotaCampi(Sk, 0, 1)
 
                   ' The field name is "DB001" plus the three-digit slot number, e.g. 7 gives
                   ' "DB001007". The Sq index always equals that suffix.
